@@ -1,0 +1,4 @@
+Partial Public Class TrackingFrm
+    Inherits System.Windows.Forms.Form
+
+End Class
