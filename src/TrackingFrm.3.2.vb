@@ -108,7 +108,7 @@ Partial Public Class TrackingFrm
     ''' ReqData sends no request.
     ''' </summary>
     Private Function BuildTrackpointsPollUrl() As String
-        Dim baseUrl As String = "https://trackserver.example/otm/api/v1/"
+        Dim baseUrl As String = My.Settings.TrackingServer
         Dim pollIds As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         Dim urlBuilder As New StringBuilder()
         Dim pointCount As Integer = 0
@@ -207,6 +207,66 @@ Partial Public Class TrackingFrm
             lastTrackingDownloadError = "Download failed: " & downloadResult.ErrorMessage
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Runs on the UI thread when the download ends. New points (not already stored with the same
+    ''' ID and R, and not older than ignoreBefore) go into DT1 and onto their member's track file;
+    ''' then the chosen pilot's display follows. A failure, or a body that does not parse, adds
+    ''' nothing and is shown on the status line.
+    ''' </summary>
+    Private Sub BackgroundGetData_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BackgroundGetData.RunWorkerCompleted
+        sw1.Stop()
+        time1.Text = sw1.Elapsed.TotalMilliseconds
+        Dim downloadResult As TrackingDownloadResult = CType(e.Result, TrackingDownloadResult)
+        Dim points As List(Of ResultData) = Nothing
+
+        If downloadResult.Success Then
+            _downloadRateLimitBackoff.RegisterSuccess()
+            lastTrackingResponseBody = downloadResult.Body
+            Try
+                ' Times stay as the server wrote them, so TS keeps its invariant ISO form.
+                points = JsonConvert.DeserializeObject(Of List(Of ResultData))(downloadResult.Body, New JsonSerializerSettings With {.DateParseHandling = DateParseHandling.None})
+            Catch ex As Exception
+                webError = True
+                lastTrackingDownloadError = "Download failed: " & ex.Message
+            End Try
+        End If
+
+        If points Is Nothing Then
+            If downloadResult.RateLimited Then
+                ErrorMsg.Text = _downloadRateLimitBackoff.FormatWaitingStatus("Download", System.DateTime.UtcNow)
+            Else
+                ErrorMsg.Text = lastTrackingDownloadError
+            End If
+            ErrorMsg.BackColor = Color.NavajoWhite
+            R.BackColor = Color.Gainsboro
+            RefreshStreamIfVisible()
+            Exit Sub
+        End If
+
+        For Each point As ResultData In points
+            Dim pointTime As DateTime
+            Dim pointId As Integer
+            Dim lat As Double
+            Dim lon As Double
+            If Not DateTime.TryParse(point.TimeStampUTC, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, pointTime) Then Continue For
+            If pointTime < ignoreBefore OrElse Not Integer.TryParse(point.id, pointId) Then Continue For
+            If DS1.DT1.Select(common.DataViewFilterEquals("ID", point.Pilot) & " AND R = " & pointId).Length > 0 Then Continue For
+
+            DS1.DT1.Rows.Add(point.Pilot, point.TimeStampUTC, pointId, point.lat, point.lon, point.alt, point.dir, point.spd, point.wp, point.wlat, point.wlon, point.wdtg, point.wbrg, point.wete, point.fwalt, point.fwdir, point.fwspd)
+
+            ' Only members whose track file SetFiles prepared get the point appended.
+            Dim trackFile As String = appData & point.Pilot & ".plt"
+            If File.Exists(trackFile) AndAlso Double.TryParse(point.lat, NumberStyles.Float, CultureInfo.InvariantCulture, lat) AndAlso Double.TryParse(point.lon, NumberStyles.Float, CultureInfo.InvariantCulture, lon) Then
+                LocalAddLine(trackFile, lat, lon, Val(point.alt), 0)
+            End If
+        Next
+
+        ProcessNewData()
+        ErrorMsg.Text = "" : ErrorMsg.BackColor = Color.Silver
+        If Not paused Then R.BackColor = Color.Orange
+        RefreshStreamIfVisible()
     End Sub
 
     ''' <summary>

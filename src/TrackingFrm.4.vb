@@ -56,8 +56,7 @@ Partial Public Class TrackingFrm
     Private Sub OpenSettingsWindow()
         EnsureSettingsWindow()
 
-        'stream server hardcoded
-        Label18.Text = "Server: https://trackserver.example/otm/api/v1/"
+        Label18.Text = "Server: " & My.Settings.TrackingServer
         ' Settings store colours as ARGB integers. All four colours are set to the same value so
         ' the button shows a plain swatch that does not change on hover or press.
         Dim tempCol As Color = Color.FromArgb(My.Settings.BrgColour)

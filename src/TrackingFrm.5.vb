@@ -477,6 +477,9 @@ Partial Public Class TrackingFrm
     End Sub
 
     Private Sub IgnoreHrs_ValueChanged(sender As Object, e As EventArgs) Handles IgnoreHrs.ValueChanged
+        ' The settings binding sets the value while the form is built, before the saved data is
+        ' loaded; saving then would overwrite it with empty tables.
+        If loading Then Exit Sub
         ' The cutoff is that many hours before the present UTC time. For example, 3 hours at 14:00
         ' UTC gives 11:00 UTC.
         Me.ignoreBefore = Now.ToUniversalTime.AddHours(-CDbl(sender.value))

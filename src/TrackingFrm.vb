@@ -111,15 +111,6 @@ Partial Public Class TrackingFrm
 
 #Region "fields"
 
-    Dim firstRun As Boolean
-    Dim webError As Boolean
-
-    ''' <summary>Last successful download response body.</summary>
-    Dim lastTrackingResponseBody As String
-
-    ''' <summary>Last download failure, when <see cref="webError"/> is set.</summary>
-    Dim lastTrackingDownloadError As String
-
     ''' <summary>Minimum / maximum data-source socket timeout in seconds (default is in <see cref="TrackingHttpSecurity"/> / <see cref="ResultData.DownloadTimeoutSeconds"/>).</summary>
     Private Const TrackingDownloadTimeoutMinSeconds As Integer = 8
     ''' <summary>
@@ -147,11 +138,7 @@ Partial Public Class TrackingFrm
     ''' </summary>
     Dim wlt, wln As Double    ' wpt lat and long
     Dim wn As String
-    Dim pilotName As String
     Dim Lplotstr As String
-    Dim filesLocked As Boolean
-    Dim pointFileCrewReady As Boolean
-    Dim trackFileReady As Boolean
     ''' <summary>
     ''' Until assigned this holds DateTime.MinValue, so every real timestamp compares later than it.
     ''' </summary>
@@ -163,15 +150,8 @@ Partial Public Class TrackingFrm
     Dim _persistence As TrackingPersistence
     Private settingsFrm As TrackingSettingsFrm
     Private windsFrm As TrackingWindsFrm
-    ''' <summary>Inner width for the <b>Settings</b> group (control area inset from the panel border).</summary>
-    Private Const SettingsPanelContentWidth As Integer = 630
     ''' <summary>Gap between the pop-out window and the main form (HideBtn is hidden by design).</summary>
     Private Const SettingsFormMargin As Integer = 3
-    ''' <summary>Pop-out window client width (TableLayoutPanel padding 1 each side), excluding
-    ''' <see cref="TrackingSettingsFrm.GroupBox1"/> inset (4 each side).</summary>
-    Private Const SettingsFormClientWidth As Integer = 636
-    ''' <summary>Pop-out window outer width (client + form margins).</summary>
-    Private Const SettingsFormOuterWidth As Integer = 660
     ''' <summary>Inset between pop-out form edge and the <b>Settings</b> group (<see cref="TrackingSettingsFrm.TableLayoutPanel2"/> padding).</summary>
     Private Const SettingsPanelInset As Integer = 4
     ''' <summary>Inset from the <b>Stream</b> panel border (<see cref="StreamP"/> padding).</summary>

@@ -1,0 +1,18 @@
+''' <summary>
+''' The winds window. TrackingFrm moves its winds box into it and handles its closing and moving
+''' itself.
+''' </summary>
+Public Class TrackingWindsFrm
+    Inherits Form
+
+    Public Sub New(owner As TrackingFrm)
+        Me.Owner = owner
+        Me.Text = "Winds"
+        Me.FormBorderStyle = FormBorderStyle.FixedToolWindow
+        Me.ShowInTaskbar = False
+        Me.StartPosition = FormStartPosition.Manual
+        Me.ClientSize = New Size(171, owner.ClientSize.Height)
+        Me.Font = owner.Font
+    End Sub
+
+End Class

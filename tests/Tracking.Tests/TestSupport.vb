@@ -1,0 +1,107 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports Tracking
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the plug-in as the host does: a fresh host data folder, the form shown and driven through
+''' its controls, the server setting pointed at a stand-in server on 127.0.0.1, and the map
+''' stand-in's console lines captured.
+''' </summary>
+Public MustInherit Class PluginTest
+    Implements IDisposable
+
+    Protected ReadOnly AppData As String
+    Protected ReadOnly MapLog As New StringWriter()
+    Protected Server As TrackServer.PointServer
+    Protected PointsFile As String
+    Protected Form As TrackingFrm
+    Private ReadOnly consoleOut As TextWriter = Console.Out
+
+    Protected Sub New()
+        AppData = Path.Combine(Path.GetTempPath(), "tracking-tests", Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(AppData)
+        oziTarget.Main.appData = AppData
+        oziTarget.Main.OTL_Id = "CREW1"
+        Global.Tracking.My.MySettings.Default.Reset()
+        Console.SetOut(MapLog)
+    End Sub
+
+    ''' <summary>Team members as TeamList.xml holds them: PID, name, retrieve, button.</summary>
+    Protected Sub WriteTeamList(ParamArray members As Object()())
+        Dim team As New DS1.teamDTDataTable()
+        For Each m In members
+            Dim row As DataRow = team.Rows.Add()
+            row("PID") = m(0) : row("pilot") = m(1) : row("retrieve") = True : row("button") = True
+            If m.Length > 2 Then row("PC") = m(2)
+        Next
+        team.WriteXml(AppData & "TeamList.xml")
+    End Sub
+
+    ''' <summary>A point line of the stand-in server's points file, minutes before now.</summary>
+    Protected Shared Function PointLine(pilot As String, minutesAgo As Double, lat As Double, extra As String) As String
+        Dim ts = DateTime.UtcNow.AddMinutes(-minutesAgo).ToString("yyyy-MM-ddTHH:mm:ssZ", Globalization.CultureInfo.InvariantCulture)
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{{""Pilot"": ""{0}"", ""TimeStampUTC"": ""{1}"", ""lat"": ""{2}"", ""lon"": ""7.95""{3}}}", pilot, ts, lat, extra)
+    End Function
+
+    Protected Sub StartServer(points As IEnumerable(Of String), Optional perMinute As Integer = 0)
+        PointsFile = AppData & "points.jsonl"
+        File.WriteAllLines(PointsFile, points)
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Server = New TrackServer.PointServer(port, PointsFile, perMinute)
+        Server.Start()
+        Global.Tracking.My.MySettings.Default("TrackingServer") = Server.BaseUrl
+    End Sub
+
+    Protected Function OpenForm() As TrackingFrm
+        Form = New TrackingFrm()
+        Form.Show()
+        Pump(Function() False, 200)
+        Return Form
+    End Function
+
+    ''' <summary>Lets the form's messages, timers and worker completions run until done or timed out.</summary>
+    Protected Shared Function Pump(done As Func(Of Boolean), Optional timeoutMs As Integer = 8000) As Boolean
+        Dim watch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            If done() Then Return True
+            Thread.Sleep(20)
+        Loop While watch.ElapsedMilliseconds < timeoutMs
+        Return done()
+    End Function
+
+    ''' <summary>Clicks the pilot's button in the pilot list, as a user chooses a pilot.</summary>
+    Protected Sub ChoosePilot(name As String)
+        For Each row As DataGridViewRow In Form.btnDGV.Rows
+            If CStr(row.Cells("pilot").Value) = name Then
+                Form.btnDGV.CurrentCell = row.Cells("pilot")
+                Invoke(Form.btnDGV, "OnCellClick", New DataGridViewCellEventArgs(row.Cells("pilot").ColumnIndex, row.Index))
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("no pilot button " & name)
+    End Sub
+
+    ''' <summary>Raises a control's protected event method, as a user's action on it does.</summary>
+    Protected Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(target, args)
+    End Sub
+
+    Protected Function MapCalls() As String()
+        Return MapLog.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("map: ")).ToArray()
+    End Function
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        If Form IsNot Nothing AndAlso Not Form.IsDisposed Then Form.Close()
+        If Server IsNot Nothing Then Server.Stop()
+        Console.SetOut(consoleOut)
+        Application.DoEvents()
+    End Sub
+
+End Class
