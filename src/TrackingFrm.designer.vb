@@ -580,6 +580,7 @@ Partial Class TrackingFrm
         Me.T_Buttons.Controls.Add(Me.trackProj_Btn, 1, 2)
         Me.T_Buttons.Controls.Add(Me.showTrack_Btn, 2, 2)
         Me.T_Buttons.Controls.Add(Me.PauseB, 0, 3)
+        Me.T_Buttons.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.0!)
         Me.T_Buttons.Name = "T_Buttons"
         Me.T_Buttons.RowCount = 4
         Me.T_Buttons.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 28.0!))
@@ -1234,8 +1235,7 @@ Partial Class TrackingFrm
         '
         'TrackingFrm
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.AutoSize = True
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.Controls.Add(Me.FlowLayoutPanel1)

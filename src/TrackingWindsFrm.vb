@@ -15,4 +15,13 @@ Public Class TrackingWindsFrm
         Me.Font = owner.Font
     End Sub
 
+    ' Mono raises LocationChanged when the window is first shown although it has not moved; only
+    ' a real move reaches TrackingFrm, which would otherwise move the main window after it.
+    Private shownLocation As Point
+    Protected Overrides Sub OnLocationChanged(e As EventArgs)
+        If Location = shownLocation Then Return
+        shownLocation = Location
+        MyBase.OnLocationChanged(e)
+    End Sub
+
 End Class

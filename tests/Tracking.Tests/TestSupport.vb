@@ -25,8 +25,20 @@ Public MustInherit Class PluginTest
         Directory.CreateDirectory(AppData)
         oziTarget.Main.appData = AppData
         oziTarget.Main.OTL_Id = "CREW1"
-        Global.Tracking.My.MySettings.Default.Reset()
+        ResetSettings()
         Console.SetOut(MapLog)
+    End Sub
+
+    ''' <summary>Every user setting back to its default (Mono's Reset keeps the saved values).</summary>
+    Protected Shared Sub ResetSettings()
+        Dim settings = Global.Tracking.My.MySettings.Default
+        For Each setting As System.Configuration.SettingsProperty In settings.Properties
+            If setting.PropertyType Is GetType(System.Collections.Specialized.StringCollection) Then
+                settings(setting.Name) = New System.Collections.Specialized.StringCollection()
+            ElseIf setting.Attributes.ContainsKey(GetType(System.Configuration.UserScopedSettingAttribute)) Then
+                settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+            End If
+        Next
     End Sub
 
     ''' <summary>Team members as TeamList.xml holds them: PID, name, retrieve, button.</summary>
