@@ -209,7 +209,7 @@ Partial Class TrackingFrm
         Me.FlowLayoutPanel1.Controls.Add(Me.TwindsBox)
         Me.FlowLayoutPanel1.Location = New System.Drawing.Point(0, 0)
         Me.FlowLayoutPanel1.Margin = New System.Windows.Forms.Padding(0)
-        Me.FlowLayoutPanel1.MaximumSize = New System.Drawing.Size(160, 0)
+        Me.FlowLayoutPanel1.MaximumSize = New System.Drawing.Size(156, 0)
         Me.FlowLayoutPanel1.Name = "FlowLayoutPanel1"
         Me.FlowLayoutPanel1.WrapContents = False
         '
