@@ -50,6 +50,9 @@ Partial Public Class TrackingFrm
     ''' </summary>
     Private Sub DrawSec_ValueChanged(sender As System.Object, e As System.EventArgs) Handles drawSec.ValueChanged
         Me.TimerDraw.Interval = sender.value * 1000
+        ' The settings binding writes the new value only after this handler, and ApplyDrawMode
+        ' reads it.
+        If Not loading Then My.Settings.drawTime = drawSec.Value
         ApplyDrawMode()
     End Sub
 
@@ -190,10 +193,10 @@ Partial Public Class TrackingFrm
                 If oziTarget.Main._windColumnorder = "ALT-SPD-DIR" Then
                     .Columns("D_alt").DisplayIndex = 0
                     .Columns("D_spd").DisplayIndex = 1
-                    .Columns("D_Dir").DisplayIndex = 2
+                    .Columns("D_dir").DisplayIndex = 2
                 Else
                     .Columns("D_alt").DisplayIndex = 0
-                    .Columns("D_Dir").DisplayIndex = 1
+                    .Columns("D_dir").DisplayIndex = 1
                     .Columns("D_spd").DisplayIndex = 2
                 End If
                 .RowTemplate.Height = 22

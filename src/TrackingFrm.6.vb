@@ -178,6 +178,8 @@ Partial Public Class TrackingFrm
         My.Settings.c7f = Geo.GetContrastingColor(My.Settings.c7)
     End Sub
     Private Sub CrewDotSize_ValueChanged(sender As Object, e As EventArgs) Handles CrewDotSize.ValueChanged
+        ' ProcessCrewDot reads the setting, which the binding writes only after this handler.
+        If Not loading Then My.Settings.CrewDotSize = CrewDotSize.Value
         ' Only an existing entry is reset to -1; a crew not yet in drawnlist stays absent.
         If drawnlist.ContainsKey(CrewID) Then drawnlist(CrewID) = -1
         ProcessCrewDot()

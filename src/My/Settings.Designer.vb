@@ -20,9 +20,8 @@ Namespace My
         End Property
         ''' <summary>
         ''' Mono's bindings follow a data source through its NameChanged events rather than
-        ''' PropertyChanged, so the settings that the code writes while a control shows them raise one.
+        ''' PropertyChanged, so the colours that the layout reset writes raise one.
         ''' </summary>
-        Public Event WindsShowChanged As EventHandler
         Public Event c1Changed As EventHandler
         Public Event c2Changed As EventHandler
         Public Event c3Changed As EventHandler
@@ -166,7 +165,6 @@ Namespace My
             End Get
             Set
                 Me("WindsShow") = value
-                RaiseEvent WindsShowChanged(Me, EventArgs.Empty)
             End Set
         End Property
 

@@ -13,9 +13,15 @@ Namespace OnOFF
             End With
         End Sub
 
-        ''' <summary>An "on" toggle is shown green, so its state reads at a glance.</summary>
+        ''' <summary>
+        ''' An "on" toggle is shown green, so its state reads at a glance. A bound toggle writes its
+        ''' state to its data source before it tells its listeners.
+        ''' </summary>
         Protected Overrides Sub OnCheckedChanged(e As EventArgs)
             If Checked Then BackColor = Color.LightGreen Else BackColor = SystemColors.Control
+            For Each b As Binding In DataBindings
+                If b.PropertyName = "Checked" Then b.WriteValue()
+            Next
             MyBase.OnCheckedChanged(e)
         End Sub
 
