@@ -136,7 +136,7 @@ Friend NotInheritable Class TrackingHttpRateLimitBackoff
         End If
 
         Dim utc As DateTime
-        If DateTime.TryParse(raw, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal, utc) Then
+        If DateTime.TryParse(raw, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal Or DateTimeStyles.AdjustToUniversal, utc) Then
             Dim until = utc - Date.UtcNow
             ' A date that has already passed yields no hint, so exponential backoff applies.
             If until > TimeSpan.Zero Then
