@@ -227,6 +227,7 @@ Partial Public Class TrackingFrm
             Try
                 ' Times stay as the server wrote them, so TS keeps its invariant ISO form.
                 points = JsonConvert.DeserializeObject(Of List(Of ResultData))(downloadResult.Body, New JsonSerializerSettings With {.DateParseHandling = DateParseHandling.None})
+                If points Is Nothing Then lastTrackingDownloadError = "Download failed: empty answer"
             Catch ex As Exception
                 webError = True
                 lastTrackingDownloadError = "Download failed: " & ex.Message

@@ -254,8 +254,10 @@ Partial Public Class TrackingFrm
             TrackedDGV.Rows(ind).Selected = True
         Catch ex As Exception
         End Try
-        For Each dataGridViewRow As DataGridViewRow In TrackedDGV.SelectedRows
-            TrackedDGV.Rows.Remove(dataGridViewRow)
+        ' The member is deleted from the team list through its bound row; removing only the grid
+        ' row (as Mono's grid does) would leave it to come back at Done.
+        For Each dataGridViewRow As DataGridViewRow In TrackedDGV.SelectedRows.Cast(Of DataGridViewRow)().ToList()
+            CType(dataGridViewRow.DataBoundItem, DataRowView).Delete()
         Next
         SetPilotListHeight()
         MakeButtons()
