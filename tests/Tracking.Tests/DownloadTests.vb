@@ -89,10 +89,7 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub UnparsableAnswerIsShownAsFailureAndAddsNothing()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
-        probe.Stop()
+        Dim url = "http://127.0.0.1:" & FreePort() & "/"
         Using http As New HttpListener()
             http.Prefixes.Add(url)
             http.Start()

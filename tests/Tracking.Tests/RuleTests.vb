@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Text.RegularExpressions
 Imports System.Threading.Tasks
 Imports Tracking
@@ -9,10 +8,7 @@ Public Class RuleTests
 
     ''' <summary>A real 429 answer, with the given header name/value pairs, from a listener on 127.0.0.1.</summary>
     Private Shared Function RateLimited(ParamArray headers As String()) As HttpWebResponse
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
-        probe.Stop()
+        Dim url = "http://127.0.0.1:" & FreePort() & "/"
         Using listener As New HttpListener()
             listener.Prefixes.Add(url)
             listener.Start()

@@ -22,29 +22,6 @@ Public Class SessionTests
         Assert.Contains("Anna", File.ReadAllText(AppData & "ozilive.pnt"))
     End Sub
 
-    ''' <summary>Answers the next modal dialog from a timer: the file name, or the first base colour, then OK.</summary>
-    Private Shared Sub AnswerDialog(Optional fileName As String = Nothing)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick,
-            Sub()
-                Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
-                If dialog Is Nothing Then Return
-                t.Dispose()
-                Dim all = Descendants(dialog)
-                If fileName Is Nothing Then
-                    Invoke(all.First(Function(c) c.GetType().Name = "SmallColorControl"), "OnClick", EventArgs.Empty)
-                Else
-                    all.First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                End If
-                all.OfType(Of Button)().First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text)).PerformClick()
-            End Sub
-        t.Start()
-    End Sub
-
-    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Descendants(x)))
-    End Function
-
     Private Function PanelOrder() As String()
         Return Form.MainFLP.Controls.Cast(Of Control)().Select(Function(c) c.Name).Where(Function(n) n.StartsWith("T_") AndAlso n <> "T_Pilots" AndAlso n <> "T_Buttons").ToArray()
     End Function

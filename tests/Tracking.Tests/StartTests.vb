@@ -22,20 +22,6 @@ Public Class StartTests
         End With
     End Sub
 
-    ''' <summary>Answers the next file dialog as a user does: types the file name and presses Save or Open.</summary>
-    Private Shared Sub AnswerFileDialog(fileName As String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick,
-            Sub()
-                Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm")
-                If d Is Nothing Then Return
-                t.Dispose()
-                d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-            End Sub
-        t.Start()
-    End Sub
-
     <Fact>
     Public Sub StartRestoresWhatTheLastSessionSaved()
         WriteTeamList({"PIL01", "Anna"}, {"PIL02", "Bob"})
@@ -92,12 +78,12 @@ Public Class StartTests
         With Form
             .settingsBtn.PerformClick()
             .EditList_Btn.PerformClick()
-            AnswerFileDialog(exported)
+            AnswerDialog(exported)
             .Export_Btn.PerformClick()
             Assert.True(File.Exists(exported))
             .ClearAll_Btn.PerformClick()
             Assert.Equal(0, .TrackedDGV.Rows.Count)
-            AnswerFileDialog(exported)
+            AnswerDialog(exported)
             .Import_Btn.PerformClick()
             .EditList_Btn.PerformClick()
         End With

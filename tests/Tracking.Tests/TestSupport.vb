@@ -61,14 +61,40 @@ Public MustInherit Class PluginTest
     Protected Sub StartServer(points As IEnumerable(Of String), Optional perMinute As Integer = 0)
         PointsFile = AppData & "points.jsonl"
         File.WriteAllLines(PointsFile, points)
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Server = New TrackServer.PointServer(port, PointsFile, perMinute)
+        Server = New TrackServer.PointServer(FreePort(), PointsFile, perMinute)
         Server.Start()
         Global.Tracking.My.MySettings.Default("TrackingServer") = Server.BaseUrl
     End Sub
+
+    Protected Shared Function FreePort() As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    ''' <summary>Answers the next modal dialog from a timer: the file name, or the first base colour, then OK.</summary>
+    Protected Shared Sub AnswerDialog(Optional fileName As String = Nothing)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+                If dialog Is Nothing Then Return
+                t.Dispose()
+                Dim all = Descendants(dialog)
+                If fileName Is Nothing Then
+                    Invoke(all.First(Function(c) c.GetType().Name = "SmallColorControl"), "OnClick", EventArgs.Empty)
+                Else
+                    all.First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                End If
+                all.OfType(Of Button)().First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text)).PerformClick()
+            End Sub
+        t.Start()
+    End Sub
+
+    Protected Shared Function Descendants(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
 
     Protected Function OpenForm() As TrackingFrm
         Form = New TrackingFrm()
