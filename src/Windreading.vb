@@ -48,28 +48,19 @@ Public Class Windreading
             MyBase.New(builder)
         End Sub
 
-        Public Property Alt As Double
-            Get
-                Return CDbl(Me("Alt"))
-            End Get
+        Public WriteOnly Property Alt As Double
             Set(value As Double)
                 Me("Alt") = value
             End Set
         End Property
 
-        Public Property Dir As Double
-            Get
-                Return CDbl(Me("Dir"))
-            End Get
+        Public WriteOnly Property Dir As Double
             Set(value As Double)
                 Me("Dir") = value
             End Set
         End Property
 
-        Public Property Spd As Double
-            Get
-                Return CDbl(Me("Spd"))
-            End Get
+        Public WriteOnly Property Spd As Double
             Set(value As Double)
                 Me("Spd") = value
             End Set

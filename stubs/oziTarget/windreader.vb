@@ -84,37 +84,25 @@ Namespace oziTarget
                 MyBase.New(builder)
             End Sub
 
-            Public Property Alt As Double
-                Get
-                    Return CDbl(Me("Alt"))
-                End Get
+            Public WriteOnly Property Alt As Double
                 Set(value As Double)
                     Me("Alt") = value
                 End Set
             End Property
 
-            Public Property Dir As Double
-                Get
-                    Return CDbl(Me("Dir"))
-                End Get
+            Public WriteOnly Property Dir As Double
                 Set(value As Double)
                     Me("Dir") = value
                 End Set
             End Property
 
-            Public Property Spd As Double
-                Get
-                    Return CDbl(Me("Spd"))
-                End Get
+            Public WriteOnly Property Spd As Double
                 Set(value As Double)
                     Me("Spd") = value
                 End Set
             End Property
 
-            Public Property Colour As String
-                Get
-                    Return CStr(Me("Colour"))
-                End Get
+            Public WriteOnly Property Colour As String
                 Set(value As String)
                     Me("Colour") = value
                 End Set
