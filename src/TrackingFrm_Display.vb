@@ -19,7 +19,7 @@ Partial Public Class TrackingFrm
         Dim fc As Integer = CInt(My.Settings.CrewColour)
         Dim size = Convert.ToInt32(My.Settings.CrewDotSize)
         Dim dv As New DataView
-        dv = DS1.DT1.DefaultView
+        dv.Table = DS1.DT1
         dv.RowFilter = DataViewFilterEquals("ID", id)
         dv.Sort = "TS DESC"
         If dv.Count > 0 Then
@@ -389,6 +389,8 @@ Partial Public Class TrackingFrm
             ClearPointFile(2)
             ApplyDrawMode()
         Else
+            ' The grid's pending edit of the current row is ended, so Plist holds it.
+            TrackedDGV.BindingContext(Plist).EndCurrentEdit()
             TrackedDGV.Enabled = False
             EditList_Btn.Text = "Edit"
             SetPilotListHeight()
@@ -600,10 +602,12 @@ Partial Public Class TrackingFrm
         With TrackedDGV
             .Columns(0).Visible = False
             .Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-            ' Column 1 is fixed at 76 pixels and column 2 takes the remaining width.
+            ' Column 1 is fixed at 76 pixels and column 2 takes the remaining width, at least 100
+            ' pixels so the names can be read.
             .Columns(1).MinimumWidth = 76
             .Columns(1).Width = 76
             .Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            .Columns(2).MinimumWidth = 100
             .ClearSelection()
         End With
     End Sub

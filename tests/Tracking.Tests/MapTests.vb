@@ -131,13 +131,15 @@ Public Class MapTests
                       Form.CrewDotSize.Value = 9
                       Form.closeSettings2_btn.PerformClick()
                   End Sub)
+        NewPosition(46.615)
         Form.DrawBtn.PerformClick()
     End Sub
 
     <Fact>
-    Public Sub CrewDotIsDrawnInCrewColourAndSizeAndCentredOn()
+    Public Sub CrewDotIsDrawnBesidePilotDotInCrewColourAndSizeAndCentredOn()
         DrawCrew()
-        Assert.Equal("map: oziLoadPTfile 3 " & AppData & "oziliveCrew.pnt", MapCalls().Last())
+        Assert.Equal({"map: oziLoadPTfile 2 " & AppData & "ozilive.pnt", "map: oziLoadPTfile 3 " & AppData & "oziliveCrew.pnt"}, MapCalls().Where(Function(c) c.Contains("oziLoadPTfile")))
+        Assert.Equal("46.615,7.95,0,Anna,,,,-777", Pnt().Last())
         Dim crew = Pnt("oziliveCrew.pnt")
         Assert.Equal({CStr(oziTarget.Maths.ColourToRGB(S.CrewColour)), "9"}, crew(4).Split(","c).Skip(1).Take(2))
         Assert.Equal("46.6,7.95,0,,,,,-777", crew(5))

@@ -13,12 +13,17 @@ Public Class StartTests
         Return team.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("PID"))).ToArray()
     End Function
 
-    Private Sub SetMember(row As Integer, pid As String, name As String)
-        With Form.TrackedDGV.Rows(row)
-            .Cells("PID").Value = pid
-            .Cells("pilot").Value = name
-            .Cells("retrieve").Value = True
-            .Cells("button").Value = True
+    ''' <summary>Types PID and name into a row as a user does, then ticks "retrieve" and "button".</summary>
+    Private Sub TypeMember(row As Integer, pid As String, name As String)
+        With Form.TrackedDGV
+            For Each typed In {({"PID", pid}), ({"pilot", name})}
+                .CurrentCell = .Rows(row).Cells(typed(0))
+                .BeginEdit(True)
+                .EditingControl.Text = typed(1)
+            Next
+            .CurrentCell = .Rows(row).Cells("retrieve")
+            .CurrentRow.Cells("retrieve").Value = True
+            .CurrentRow.Cells("button").Value = True
         End With
     End Sub
 
@@ -48,21 +53,21 @@ Public Class StartTests
 
     <Fact>
     Public Sub EditingTheTeamListSavesItAndRebuildsButtonsAndTracks()
-        WriteTeamList({"PIL09", "Old"})
         OpenForm()
         With Form
             .settingsBtn.PerformClick()
             .EditList_Btn.PerformClick()
             Assert.Equal("Done", .EditList_Btn.Text)
-            .ClearAll_Btn.PerformClick()
-            .addRow_Btn.PerformClick()
-            .addRow_Btn.PerformClick()
-            SetMember(0, "PIL01", "Anna")
-            SetMember(1, "PIL02", "Bob")
-            .TrackedDGV.CurrentCell = .TrackedDGV.Rows(1).Cells("pilot")
-            .delRow_Btn.PerformClick()
+            TypeMember(0, "PIL01", "Anna")
             .EditList_Btn.PerformClick()
             Assert.Equal("Edit", .EditList_Btn.Text)
+            Assert.Equal({"Anna"}, Buttons())
+            Assert.InRange(.TrackedDGV.Columns("pilot").Width, 100, 200)
+            .EditList_Btn.PerformClick()
+            .addRow_Btn.PerformClick()
+            TypeMember(1, "PIL02", "Bob")
+            .delRow_Btn.PerformClick()
+            .EditList_Btn.PerformClick()
         End With
         Assert.Equal({"PIL01"}, SavedTeam())
         Assert.Equal({"Anna"}, Buttons())
