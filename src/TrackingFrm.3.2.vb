@@ -273,7 +273,7 @@ Partial Public Class TrackingFrm
     ''' <summary>
     ''' This fallback searches all rows regardless of the view filter and picks the newest parseable
     ''' TS for the ID, matched case-insensitively. On equal times the later row wins. It returns
-    ''' Nothing when there is no match or the row is not in the DefaultView.
+    ''' Nothing when there is no match.
     ''' </summary>
     Private Function FindLatestTrackRowView(pilotId As String) As DataRowView
         Dim latestRow As DataRow = Nothing
@@ -305,7 +305,9 @@ Partial Public Class TrackingFrm
             Return Nothing
         End If
 
-        For Each dataRowView As DataRowView In Me.DS1.DT1.DefaultView
+        ' The shared DefaultView holds the filter that found nothing, so an unfiltered view is
+        ' searched.
+        For Each dataRowView As DataRowView In New DataView(Me.DS1.DT1)
             If Object.ReferenceEquals(dataRowView.Row, latestRow) Then
                 Return dataRowView
             End If

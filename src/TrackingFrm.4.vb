@@ -196,6 +196,8 @@ Partial Public Class TrackingFrm
         My.Settings.Move = False
 
         setfields()
+        ' The list is cleared once here, so the nested panels' labels add to the ones before them.
+        Main._list.Clear()
         GetChilds(MainFLP)
 
         'initial loading of data facillitates slow internet connection.

@@ -28,8 +28,9 @@ Partial Public Class TrackingFrm
     End Sub
 
     Private Sub RetDGV_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles TrackedDGV.CellClick
-        ' Only columns 9, 10 and 11 hold colours; clicks on any other cell are ignored here.
-        If e.ColumnIndex = 9 Or e.ColumnIndex = 10 Or e.ColumnIndex = 11 Then
+        ' Only columns 9, 10 and 11 hold colours; clicks on any other cell, or on a header, are
+        ' ignored here.
+        If e.RowIndex >= 0 AndAlso (e.ColumnIndex = 9 Or e.ColumnIndex = 10 Or e.ColumnIndex = 11) Then
             ' Matching the selection colour to the cell colour keeps the clicked cell showing its
             ' own colour instead of the selection highlight.
             TrackedDGV.Item(e.ColumnIndex, e.RowIndex).Style.SelectionBackColor = TrackedDGV.Item(e.ColumnIndex, e.RowIndex).Style.BackColor

@@ -423,7 +423,6 @@ Partial Public Class TrackingFrm
 
     End Sub
     Public Sub GetChilds(ByVal control As Control)
-        Main._list.Clear()
         For Each child As Control In control.Controls
             If TypeOf child Is Label Then
                 Main._list.Add(child)

@@ -43,6 +43,8 @@ Public Class StartTests
 
         OpenForm()
         With Form
+            Assert.Contains(.ErrorMsg, oziTarget.Main._list)
+            Assert.Contains(.ALT_data, oziTarget.Main._list)
             Assert.Equal({"Anna", "Bob"}, Buttons())
             Assert.Equal("Anna", .PilotSel.Text)
             Assert.Equal("285°", .HDG_data.Text)
