@@ -1,4 +1,0 @@
-Partial Public Class TrackingFrm
-    Inherits System.Windows.Forms.Form
-
-End Class
