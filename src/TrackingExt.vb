@@ -1,5 +1,4 @@
 Imports oziTarget.Main
-Imports System.Windows.Forms
 Imports System.ComponentModel.Composition
 
 <Export(GetType(IMethod))> _

@@ -1,13 +1,6 @@
 Imports System.IO
 Imports System.Globalization
-Imports System.Xml
-Imports System.Xml.XPath
 Imports System.Text
-Imports System.Math
-Imports Newtonsoft.Json
-Imports oziTarget
-Imports OTGeo
-
 
 Partial Public Class TrackingFrm
     Inherits System.Windows.Forms.Form

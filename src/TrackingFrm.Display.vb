@@ -1,6 +1,4 @@
-Imports OnOFF
 Imports oziTarget
-Imports Tracking.common
 Imports System.IO
 Imports System.Globalization
 Imports System.Text

@@ -1,16 +1,11 @@
 Imports System.Globalization
-Imports System.Threading
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Net
 Imports System.Text
-Imports System.Web
 Imports Newtonsoft.Json
-Imports Newtonsoft.Json.Linq
-Imports System.Data.SqlClient
 
 Imports oziTarget
-Imports OnOFF
 
 Partial Public Class TrackingFrm
     'Timers*****************************************************************

@@ -2,13 +2,8 @@ Option Explicit On
 
 Imports System.Globalization
 Imports System.Threading
-Imports System.IO
-Imports System.Web
-Imports Newtonsoft.Json
-Imports Newtonsoft.Json.Linq
 
 Imports oziTarget
-Imports OnOFF
 
 Partial Public Class TrackingFrm
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,3 @@
-Imports OnOFF
 Imports oziTarget
 Imports OTGeo
 

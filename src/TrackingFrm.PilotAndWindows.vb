@@ -1,9 +1,3 @@
-Imports System.Windows.Forms.CheckBox
-Imports System.Reflection.Emit
-Imports System.Timers
-Imports System.ComponentModel
-Imports TrackingCommon
-
 Partial Public Class TrackingFrm
     Inherits System.Windows.Forms.Form
 

@@ -1,7 +1,4 @@
 Imports System.IO
-Imports System.Web
-Imports Newtonsoft.Json
-Imports Newtonsoft.Json.Linq
 
 Imports oziTarget
 

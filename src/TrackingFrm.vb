@@ -1,10 +1,3 @@
-Imports System.Threading
-Imports System.IO
-Imports System.Net
-Imports System.ComponentModel
-Imports System.Xml.Serialization
-Imports Newtonsoft.Json
-Imports System.Net.Sockets
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class TrackingFrm
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,5 @@
 Imports System.Globalization
 Imports System.IO
-Imports System.Windows.Forms
-Imports System.Xml
 
 ''' <summary>
 ''' Owns the on-disk XML/persistence layer for tracking session state.
