@@ -90,7 +90,7 @@ Partial Public Class TrackingFrm
     Private Function GetTrackingDownloadTimeoutMs() As Integer
         Dim timeoutSeconds As Integer = Convert.ToInt32(My.Settings.DLtime)
 
-        If timeoutSeconds < 8 Then timeoutSeconds = 8
+        If timeoutSeconds < TrackingDownloadTimeoutMinSeconds Then timeoutSeconds = TrackingDownloadTimeoutMinSeconds
         If timeoutSeconds > TrackingDownloadTimeoutMaxSeconds Then timeoutSeconds = TrackingDownloadTimeoutMaxSeconds
 
         Return timeoutSeconds * 1000

@@ -501,7 +501,7 @@ Partial Public Class TrackingFrm
     Private Function MeasureSettingsGroupHeight(tableHeight As Integer) As Integer
         ' For example, with T_Settings.Top at 15 and a table height of 79, the group is 22 + 15 +
         ' 79 + 4 = 120.
-        Return 22 + T_Settings.Top + tableHeight + 4
+        Return SettingsGroupChromeHeight + T_Settings.Top + tableHeight + 4
     End Function
 
     Private Function GetSettingsPanelLayoutWidth() As Integer
@@ -558,7 +558,7 @@ Partial Public Class TrackingFrm
         ' StreamP and GroupBox2 start hidden in the settings window.
         StreamP.Visible = False
         StreamP.Margin = Padding.Empty
-        StreamP.Padding = New Padding(2)
+        StreamP.Padding = New Padding(StreamGroupContentPadding)
         T_Stream.Dock = DockStyle.Fill
         T_Stream.Visible = True
         settingsFrm.Controls.Add(SettingsP)

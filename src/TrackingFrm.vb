@@ -154,7 +154,7 @@ Partial Public Class TrackingFrm
     ''' <summary>Default <b>Stream</b> GroupBox chrome above the content box (when not maximized).</summary>
     Private Const StreamGroupChromeHeight As Integer = 22
     ''' <summary>Pop-out winds window (<see cref="TrackingWindsFrm"/>): table padding ×2 plus two 5 px columns.</summary>
-    Private Const WindsWindowClientWidth As Integer = 171
+    Friend Const WindsWindowClientWidth As Integer = 171
     ''' <summary>Pop-out winds window outer width (client + form margins).</summary>
     Private Const WindsWindowOuterWidth As Integer = 175
     ''' <summary>

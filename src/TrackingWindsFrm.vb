@@ -6,7 +6,7 @@ Public Class TrackingWindsFrm
 
     Public Sub New(owner As TrackingFrm)
         MyBase.New(owner, "Winds")
-        Me.ClientSize = New Size(171, owner.ClientSize.Height)
+        Me.ClientSize = New Size(TrackingFrm.WindsWindowClientWidth, owner.ClientSize.Height)
     End Sub
 
 End Class
