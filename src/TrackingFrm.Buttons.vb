@@ -292,9 +292,8 @@ Partial Public Class TrackingFrm
     End Sub
 
     Private Sub TrkName_Click(sender As System.Object, e As System.EventArgs) Handles displayOptions_Btn.Click
-        Dim _track As String = My.Settings.trackDisplay
         ' Each click moves the mode through None, then Name, then Dot, and back to None.
-        Select Case _track
+        Select Case My.Settings.trackDisplay
             Case "None"
                 My.Settings.trackDisplay = "Name"
                 displayOptions_Btn.Image = My.Resources.Tracking_name
@@ -570,7 +569,7 @@ Partial Public Class TrackingFrm
         custcolours.Add(oziTarget.Maths.ColourToRGB(ETE_data.BackColor.ToArgb))
         ' Duplicate colours are removed before they become the dialog's custom colours. The dialog
         ' takes Win32 colour values, so each colour goes through ColourToRGB.
-        Dim colours() As Integer = custcolours.Distinct().ToList.ToArray()
+        Dim colours() As Integer = custcolours.Distinct().ToArray()
 
         ' With AnyColor and FullOpen off, the dialog opens on the basic palette plus these custom
         ' colours.

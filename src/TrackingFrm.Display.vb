@@ -14,7 +14,7 @@ Partial Public Class TrackingFrm
         Dim id As String = CrewID
         Dim points As Integer = -1
         ' Only the crew's latest row, by TS, is drawn.
-        Dim fc As Integer = CInt(My.Settings.CrewColour)
+        Dim fc As Integer = My.Settings.CrewColour
         Dim size = Convert.ToInt32(My.Settings.CrewDotSize)
         Dim dv As New DataView
         dv.Table = DS1.DT1
@@ -33,8 +33,8 @@ Partial Public Class TrackingFrm
                         Exit Sub
                     End If
                 End If
-                If Not (Double.TryParse((lat), 0)) Then Exit Sub
-                If Not (Double.TryParse((lon), 0)) Then Exit Sub
+                If Not Double.TryParse(lat, 0) Then Exit Sub
+                If Not Double.TryParse(lon, 0) Then Exit Sub
                 ' A zero latitude or longitude is treated as no fix, so positions on the equator
                 ' or prime meridian are also skipped.
                 If lat = 0 Or lon = 0 Then Exit Sub
@@ -82,8 +82,8 @@ Partial Public Class TrackingFrm
                     Exit Sub
                 End If
             End If
-            If Not (Double.TryParse((lat), 0)) Then Exit Sub
-            If Not (Double.TryParse((lon), 0)) Then Exit Sub
+            If Not Double.TryParse(lat, 0) Then Exit Sub
+            If Not Double.TryParse(lon, 0) Then Exit Sub
             If lat = 0 Or lon = 0 Then Exit Sub
             If drawnlist.ContainsKey(id) Then
                 drawnlist(id) = tstamp
@@ -174,7 +174,7 @@ Partial Public Class TrackingFrm
             .Columns(6).Visible = False
             .Columns(7).Visible = False
             ' 30 pixels per button row with no header allowance. Only column 2 is shown.
-            .Height = (o2.Count * 30)
+            .Height = o2.Count * 30
         End With
         btnDGV.Refresh()
     End Sub
@@ -285,8 +285,7 @@ Partial Public Class TrackingFrm
         If WindsOpen() = False Then Exit Sub
         Dim wT1 As Windreading.wRDataTable = Windreading1.wR
         dv3 = wT1.DefaultView
-        Dim dv As New DataView
-        dv = DS1.DT1.DefaultView
+        Dim dv As DataView = DS1.DT1.DefaultView
         dv.RowFilter = DataViewFilterEquals("ID", iPilot.PID)
         ' Oldest first, so a later reading at the same altitude replaces an earlier one.
         dv.Sort = "TS Asc"
@@ -296,7 +295,7 @@ Partial Public Class TrackingFrm
             Dim tstr As String = CStr(k.item("fwalt"))
             Dim td As Double = 0
             ' Rows whose altitude is not numeric are skipped.
-            If Double.TryParse((tstr), td) = False Then Continue For
+            If Double.TryParse(tstr, td) = False Then Continue For
             Dim t1 As Double = CDbl(k.item("fwalt"))
             Dim t2 As Double = CDbl(k.item("fwdir"))
             Dim t3 As Double = CDbl(k.item("fwspd"))
@@ -476,12 +475,8 @@ Partial Public Class TrackingFrm
     ''' </summary>
     Public Sub ProjectedTrackLine(lineLength As Double, wind As Double)
         Calibration3(CDbl(lastPilot.lat), CDbl(lastPilot.lon))
-        Dim t1 = Main.T44
-        Dim pLat = Main._wgsLat
-        Dim pLon = Main._wgsLon
-        Dim w As Double = CDbl(CStr(wind))
-        Dim wRad As Double = Maths.degtorad(w)
-        Dim reciprocal As Double = Maths.calcRecip(w)
+        Dim wRad As Double = Maths.degtorad(wind)
+        Dim reciprocal As Double = Maths.calcRecip(wind)
         Dim reciprocalRad As Double = Maths.degtorad(reciprocal)
 
         Dim plat2 As Double = CDbl(lastPilot.lat)
@@ -525,13 +520,13 @@ Partial Public Class TrackingFrm
         fl.Append(l1)
 
         'Now write the track data
-        l1 = CStr(plat2) & "," & CStr(plon2) & ",1,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
+        l1 = plat2 & "," & plon2 & ",1,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
         fl.Append(l1)
-        l1 = CStr(slat) & "," & CStr(slon) & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
+        l1 = slat & "," & slon & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
         fl.Append(l1)
-        l1 = CStr(s1Lat) & "," & CStr(s1Lon) & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
+        l1 = s1Lat & "," & s1Lon & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
         fl.Append(l1)
-        l1 = CStr(s2Lat) & "," & CStr(s2Lon) & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
+        l1 = s2Lat & "," & s2Lon & ",0,   -1.0,   -1.4583333, 29-Dec-99, 11:00:00 AM" & vbLf
         fl.Append(l1)
         Using sw1 As New StreamWriter(Main.appData & "ProjectedTrackLine.plt", False)
             sw1.WriteLine(fl.ToString)
@@ -562,8 +557,6 @@ Partial Public Class TrackingFrm
             Exit Sub
         End If
         calPosition2 = Math.Abs(lat + lon)
-        Dim slat As Double = lat
-        Dim slon As Double = lon
         Dim ssunit As String
         Dim sgridUnit As IntPtr
         Dim sgridX As Double = 0
@@ -571,30 +564,25 @@ Partial Public Class TrackingFrm
         Dim wgsY As String
         Dim wgslat1 As Double = 0
         Dim wgslon1 As Double = 0
-        Dim varLat As Double
-        Dim eLat As Double
         Dim D1 As String
         Dim D2, D3, D4, D5, D6, d8, D9 As Double
         ssunit = ""
         ' Converts the position to the map program's grid so that points 5000 grid units north and
         ' east can be converted back to WGS 84 to find local scale factors.
-        OziDotNet.oziConvertLL2Grid(1, slat, slon, ssunit, sgridUnit, sgridX, sgridY, D2, D3, D4, D5, D6, d8, D9)
+        OziDotNet.oziConvertLL2Grid(1, lat, lon, ssunit, sgridUnit, sgridX, sgridY, D2, D3, D4, D5, D6, d8, D9)
         D1 = Marshal.PtrToStringAnsi(sgridUnit)
-        If slat > 0 Then wgsY = "N" Else wgsY = "S"
+        If lat > 0 Then wgsY = "N" Else wgsY = "S"
         OziDotNet.oziConvertGrid2LL(1, D1, wgsY, sgridX, sgridY + 5000, "WGS 84", wgslat1, wgslon1, D2, D3, D4, D5, D6, d8, D9)
 
-        eLat = wgslat1
         ' Latitude change per 1000 grid units. It is negative when moving north, so callers
         ' subtract it to move along a bearing.
-        latscale = CStr(((slat - eLat) / 5))
+        latscale = (lat - wgslat1) / 5
 
         OziDotNet.oziConvertGrid2LL(1, D1, wgsY, sgridX + 5000, sgridY, "WGS 84", wgslat1, wgslon1, D2, D3, D4, D5, D6, d8, D9)
 
-        varLat = wgslon1
-
         ' Longitude change per 1000 grid units, negative when moving east, on the same basis as
         ' latscale.
-        lonscale = CStr(((slon - varLat) / 5))
+        lonscale = (lon - wgslon1) / 5
     End Sub
     Private Sub DGVdressing()
         With TrackedDGV
@@ -658,7 +646,7 @@ Partial Public Class TrackingFrm
         Lplotstr += "WGS 84" & Environment.NewLine
         Lplotstr += "Reserved 1" & Environment.NewLine
         Lplotstr += "Reserved 2" & Environment.NewLine
-        Lplotstr += CStr(fc) & "," & CStr(bc) & "," & CStr(size) & ",8,0,0,-777"
+        Lplotstr += fc & "," & bc & "," & size & ",8,0,0,-777"
     End Sub
 
 End Class

@@ -316,8 +316,7 @@ Partial Public Class TrackingFrm
         ' The display updates only when the row count for the selected pilot changes, unless
         ' forceRefresh is set.
         If String.IsNullOrEmpty(iPilot.PID) Then Exit Sub
-        Dim newPilot As String = PrevPilot
-        newPilot = iPilot.PID
+        Dim newPilot As String = iPilot.PID
 
         ' This sets the filter and sort on the table's shared DefaultView, so anything else bound
         ' to that view sees them too.
@@ -458,7 +457,6 @@ Partial Public Class TrackingFrm
         PrevPilot = pilot
         ' LastTime feeds the age check in warningcolour.
         LastTime = lastPilot.TimeStampUTC
-        Exit Sub
 
     End Sub
 

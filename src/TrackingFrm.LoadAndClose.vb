@@ -179,7 +179,6 @@ Partial Public Class TrackingFrm
         ignoreBefore = Now.AddHours(-My.Settings.IgnoreHours).ToUniversalTime
         CleanupStaleData()
         SetFiles()
-        Dim count As Integer = Me.DS1.DT1.Count
 
         If firstRun Then
             ErrorMsg.Text = "Select a pilot from the list to start tracking"

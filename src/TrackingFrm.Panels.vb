@@ -61,16 +61,16 @@ Partial Public Class TrackingFrm
         indexNo = sender
         cPicker.BackColor = CType(sender, Control).BackColor
         Dim s = New List(Of Integer)
-        s.Add(Maths.ColourToRGB((ALT_data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((HDG_data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((SPD_data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((WPT_Data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((BRG_Data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((DTG_data.BackColor.ToArgb)))
-        s.Add(Maths.ColourToRGB((ETE_data.BackColor.ToArgb)))
+        s.Add(Maths.ColourToRGB(ALT_data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(HDG_data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(SPD_data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(WPT_Data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(BRG_Data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(DTG_data.BackColor.ToArgb))
+        s.Add(Maths.ColourToRGB(ETE_data.BackColor.ToArgb))
         ' Duplicates are removed so that panels sharing a colour fill only one custom-colour slot
         ' in the dialog.
-        Dim distinctData() As Integer = s.Distinct.ToList.ToArray
+        Dim distinctData() As Integer = s.Distinct.ToArray
         Dim cd As ColorDialog = New ColorDialog() With {
             .Color = sender.BackColor(),
             .AnyColor = False,
@@ -79,7 +79,7 @@ Partial Public Class TrackingFrm
         }
         If cd.ShowDialog() = DialogResult.OK Then
             sender.BackColor = cd.Color
-            sender.forecolor = Geo.GetContrastingColor((sender.backcolor))
+            sender.forecolor = Geo.GetContrastingColor(sender.backcolor)
         End If
         Try
             CType(modifyme, Control).BackColor = CType(sender, Control).BackColor
@@ -198,7 +198,7 @@ Partial Public Class TrackingFrm
             ' The waypoint deleted is the one whose name equals the pilot's name. A null or empty
             ' name deletes nothing.
             Dim W = iPilot.pilot
-            If String.IsNullOrEmpty((W)) = False Then
+            If String.IsNullOrEmpty(W) = False Then
                 OziDotNet.oziDeleteWpByName(W)
             End If
         End If
@@ -288,12 +288,7 @@ Partial Public Class TrackingFrm
                     For Each field As String In fields
                         fieldIndex += 1
                         If fieldIndex = 2 Then wptList.Add(field)
-                        If fieldIndex = 11 Then
-                            If String.IsNullOrEmpty(field) Then
-                                Exit For
-                            End If
-                            Exit For
-                        End If
+                        If fieldIndex = 11 Then Exit For
                     Next
                 End If
             End While
@@ -316,8 +311,7 @@ Partial Public Class TrackingFrm
     ''' </summary>
     Private Function DeltaTimeCalc(ts As String) As TimeSpan
         Dim z1 As DateTime = DateTime.MinValue
-        Dim z As String = ts
-        If Not DateTime.TryParse(z, z1) Then
+        If Not DateTime.TryParse(ts, z1) Then
             Return New TimeSpan
         Else
             Dim s = CDate(ts)
@@ -440,23 +434,17 @@ Partial Public Class TrackingFrm
             Dim nstring As New List(Of String)
             For Each ctrl As Control In MainFLP.Controls
                 If TypeOf ctrl Is Panel Then
-                    nstring.Add(ctrl.Name.ToString)
+                    nstring.Add(ctrl.Name)
                 End If
                 If TypeOf ctrl Is Button Then
-                    nstring.Add(ctrl.Name.ToString)
+                    nstring.Add(ctrl.Name)
                 End If
                 If TypeOf ctrl Is Label Then
-                    nstring.Add(ctrl.Name.ToString)
+                    nstring.Add(ctrl.Name)
                 End If
             Next
-            Dim n As String() = nstring.ToArray
             My.Settings.FormOrder.Clear()
-            My.Settings.FormOrder.AddRange(n)
-
-            Dim enumerator As System.Collections.Specialized.StringEnumerator = My.Settings.FormOrder.GetEnumerator()
-            While enumerator.MoveNext()
-                Dim str As String = CType(enumerator.Current, String)
-            End While
+            My.Settings.FormOrder.AddRange(nstring.ToArray)
         Catch ex As Exception
 
         End Try

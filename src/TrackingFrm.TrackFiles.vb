@@ -31,8 +31,6 @@ Partial Public Class TrackingFrm
 
             If System.IO.File.Exists(dir) Then
                 fileI = System.IO.File.GetLastWriteTimeUtc(dir)
-                Dim d As DateTime = Now
-                Dim fage As TimeSpan = d.ToUniversalTime - fileI
 
                 If fileI < ignoreBefore Then
                     LocalPrepPlot(item.pilot, item.width, ColourToRGB(item.colour))
