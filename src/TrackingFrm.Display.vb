@@ -186,20 +186,20 @@ Partial Public Class TrackingFrm
         ' Layout is held on the form hosting T_Settings, which may not be this form.
         formHost.SuspendLayout()
         Try
-            dim rowCount as Integer = Plist.Rows.Count
+            Dim rowCount As Integer = Plist.Rows.Count
             ' An empty list still keeps room for one row.
-            if rowCount < 1 then rowCount = 1
+            If rowCount < 1 Then rowCount = 1
 
-            dim headerHeight as Double = 22
-            dim rowHeight as Double = 23
+            Dim headerHeight As Double = 22
+            Dim rowHeight As Double = 23
             Try
                 headerHeight = TrackedDGV.ColumnHeadersHeight
-                if TrackedDGV.Rows.Count > 0 then rowHeight = TrackedDGV.Rows(0).Height
+                If TrackedDGV.Rows.Count > 0 Then rowHeight = TrackedDGV.Rows(0).Height
             Catch ex As Exception
             End Try
 
             ' Example: header 22, three rows of 23 gives 22 + 69 + 8 = 99.
-            dim desired As Integer = CInt(headerHeight + (rowCount * rowHeight) + 8)
+            Dim desired As Integer = CInt(headerHeight + (rowCount * rowHeight) + 8)
 
             T_Settings.RowStyles(1).Height = desired
         Finally
