@@ -20,7 +20,7 @@ Partial Public Class TrackingFrm
         Me.TimerDownload.Interval = sender.value * 1000
     End Sub
 
-    Private Sub RetDGV_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles TrackedDGV.CellClick
+    Private Sub TrackedDGV_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles TrackedDGV.CellClick
         ' Only columns 9, 10 and 11 hold colours; clicks on any other cell, or on a header, are
         ' ignored here.
         If e.RowIndex >= 0 AndAlso (e.ColumnIndex = 9 Or e.ColumnIndex = 10 Or e.ColumnIndex = 11) Then
@@ -252,7 +252,7 @@ Partial Public Class TrackingFrm
 
 
 
-    Private Sub Crerw_Btn_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles TrackCrew_Btn.CheckedChanged
+    Private Sub TrackCrew_Btn_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles TrackCrew_Btn.CheckedChanged
         If sender.checked = False Then
             ClearPointFile(3)
         Else
@@ -291,7 +291,7 @@ Partial Public Class TrackingFrm
         End If
     End Sub
 
-    Private Sub TrkName_Click(sender As System.Object, e As System.EventArgs) Handles displayOptions_Btn.Click
+    Private Sub displayOptions_Btn_Click(sender As System.Object, e As System.EventArgs) Handles displayOptions_Btn.Click
         ' Each click moves the mode through None, then Name, then Dot, and back to None.
         Select Case My.Settings.trackDisplay
             Case "None"
@@ -359,7 +359,7 @@ Partial Public Class TrackingFrm
         End If
         My.Settings.Save()
     End Sub
-    Private Sub Wpt_Click(sender As System.Object, e As System.EventArgs) Handles drawWpt_Btn.Click
+    Private Sub drawWpt_Btn_Click(sender As System.Object, e As System.EventArgs) Handles drawWpt_Btn.Click
         If oziTarget.Main.OEfound Then
             Dim pilotname As String = iPilot.pilot
             If lastPilot.wp <> "" Then
@@ -456,7 +456,7 @@ Partial Public Class TrackingFrm
     End Sub
 
     'Function to Clear pilots monitored
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles ClearDataBtn1.Click, ClearDataBtn2.Click
+    Private Sub ClearDataBtn_Click(sender As Object, e As EventArgs) Handles ClearDataBtn1.Click, ClearDataBtn2.Click
         ' paused stays True while the tables, tracks and point files are cleared. The ignoreBefore
         ' cutoff then moves to the present UTC time.
         paused = True
@@ -489,7 +489,7 @@ Partial Public Class TrackingFrm
     End Sub
 
 
-    Private Sub OnOffBTN1_CheckedChanged_1(sender As Object, e As EventArgs) Handles LiveBtn.CheckedChanged
+    Private Sub LiveBtn_CheckedChanged(sender As Object, e As EventArgs) Handles LiveBtn.CheckedChanged
         If loading = True Then Exit Sub
         ApplyDrawMode()
     End Sub
@@ -543,7 +543,7 @@ Partial Public Class TrackingFrm
         oziTarget.Winds.ImportUpdate()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles EditCB.CheckedChanged
+    Private Sub EditCB_CheckedChanged(sender As Object, e As EventArgs) Handles EditCB.CheckedChanged
         If sender.checked = True Then
             ' Slide and Move are never on together. Leaving slide mode clears the borders and
             ' saves the positions.
@@ -557,7 +557,7 @@ Partial Public Class TrackingFrm
         End If
     End Sub
     'Use a colour outut form to provide a larger number of choices than the 16 indexes in the basic colors
-    Private Sub Button3_Click_1(sender As Object, e As EventArgs) Handles cPicker.Click
+    Private Sub cPicker_Click(sender As Object, e As EventArgs) Handles cPicker.Click
 
         Dim custcolours As New List(Of Integer)
         custcolours.Add(oziTarget.Maths.ColourToRGB(ALT_data.BackColor.ToArgb))

@@ -226,11 +226,11 @@ Partial Public Class TrackingFrm
         R.BackColor = Color.Red
     End Sub
 
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addRow_Btn.Click
+    Private Sub addRow_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addRow_Btn.Click
         Plist.Rows.Add()
         SetPilotListHeight()
     End Sub
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearAll_Btn.Click
+    Private Sub ClearAll_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearAll_Btn.Click
         Plist.Clear()
         SetPilotListHeight()
         MakeButtons()
@@ -243,7 +243,7 @@ Partial Public Class TrackingFrm
         ClearPointFile(1)
         ClearPointFile(2)
     End Sub
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles delRow_Btn.Click
+    Private Sub delRow_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles delRow_Btn.Click
 
         Try
             Dim ind As Integer = TrackedDGV.CurrentCell.RowIndex
@@ -261,7 +261,7 @@ Partial Public Class TrackingFrm
         MakeButtons()
     End Sub
 
-    Private Sub Button1_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowData_Btn.Click
+    Private Sub ShowData_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowData_Btn.Click
         If GroupBox2.Visible = False Then
             GroupBox2.Visible = True
         Else
@@ -317,7 +317,7 @@ Partial Public Class TrackingFrm
         DressTWindsDGV()
     End Sub
 
-    Private Sub RetDGV_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs) Handles TrackedDGV.RowPrePaint
+    Private Sub TrackedDGV_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs) Handles TrackedDGV.RowPrePaint
         Dim i As Integer = e.RowIndex
         Dim st1 As String
         Dim fc As Color
@@ -360,14 +360,14 @@ Partial Public Class TrackingFrm
 
         End Try
     End Sub
-    Private Sub RetDGV_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles TrackedDGV.DataBindingComplete
+    Private Sub TrackedDGV_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles TrackedDGV.DataBindingComplete
         ' Rebinding replaces the grid's columns, so the buttons and column layout are rebuilt
         ' here.
         MakeButtons()
         DGVdressing()
     End Sub
 
-    Private Sub Button4_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditList_Btn.Click
+    Private Sub EditList_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditList_Btn.Click
         ' Entering edit mode pauses tracking and clears both point files so stale dots are not
         ' shown while the list changes.
         If TrackedDGV.Enabled = False Then
@@ -461,7 +461,7 @@ Partial Public Class TrackingFrm
         TeamwindsDisplay()
     End Sub
 
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideBtn.Click
+    Private Sub HideBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideBtn.Click
         If SettingsOpen() Then CloseSettingsWindow()
         If WindsOpen() Then CloseWindsWindow()
         ' Child windows close and downloading pauses before the form hides.
@@ -534,7 +534,7 @@ Partial Public Class TrackingFrm
 
     End Sub
 
-    Private Sub OnOffBTN1_CheckedChanged(sender As Object, e As EventArgs) Handles PauseB.CheckedChanged
+    Private Sub PauseB_CheckedChanged(sender As Object, e As EventArgs) Handles PauseB.CheckedChanged
         ' Skipped while loading, so restoring the saved toggle state does not trigger a data
         ' request.
         If loading Then Exit Sub

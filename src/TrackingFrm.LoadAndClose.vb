@@ -124,7 +124,7 @@ Partial Public Class TrackingFrm
         allowSettingsClose = False
     End Sub
 
-    Private Sub Teams_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub TrackingFrm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' Parsing and formatting on this thread follow English rules. For example, Double.TryParse
         ' in ProcessNewData then expects "." as the decimal point.
         Thread.CurrentThread.CurrentCulture = New CultureInfo("En", True)

@@ -54,7 +54,7 @@ Partial Public Class TrackingFrm
     ''' Clicking a data label recolours it and marks its panel as selected. When Slide is off, it
     ''' only clears any existing marking.
     ''' </summary>
-    Private Sub T_Alt_Click(sender As Object, e As EventArgs) Handles BRG_Data.Click, WPT_Data.Click, SPD_data.Click, HDG_data.Click, ALT_data.Click, ETE_data.Click, DTG_data.Click
+    Private Sub DataLabel_Click(sender As Object, e As EventArgs) Handles BRG_Data.Click, WPT_Data.Click, SPD_data.Click, HDG_data.Click, ALT_data.Click, ETE_data.Click, DTG_data.Click
         If My.Settings.Slide = False Then clearborders() : Exit Sub
         clearborders()
         modifyme = sender
@@ -142,7 +142,7 @@ Partial Public Class TrackingFrm
     ''' between the old and new positions, so the final layout depends on this call order. Only the
     ''' settings are written; no label is recoloured here.
     ''' </summary>
-    Private Sub Button3_Click_2(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub Reset_Btn_Click(sender As Object, e As EventArgs) Handles Reset_Btn.Click
         MainFLP.Controls.SetChildIndex(T_Alt, 2)
         MainFLP.Controls.SetChildIndex(T_Hdg, 3)
         MainFLP.Controls.SetChildIndex(T_Spd, 4)
@@ -184,7 +184,7 @@ Partial Public Class TrackingFrm
         ProcessCrewDot()
         DrawCrew()
     End Sub
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles locateWPT_Btn.Click
+    Private Sub locateWPT_Btn_Click(sender As Object, e As EventArgs) Handles locateWPT_Btn.Click
         If Main.OEfound = True Then
             ' A non-empty wp is the only check here; wlat and wlon must both convert to Double, or
             ' CType throws.
@@ -193,7 +193,7 @@ Partial Public Class TrackingFrm
             End If
         End If
     End Sub
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles clearWPT_Btn.Click
+    Private Sub clearWPT_Btn_Click(sender As Object, e As EventArgs) Handles clearWPT_Btn.Click
         If Main.OEfound = True Then
             ' The waypoint deleted is the one whose name equals the pilot's name. A null or empty
             ' name deletes nothing.
@@ -203,7 +203,7 @@ Partial Public Class TrackingFrm
             End If
         End If
     End Sub
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Center_Btn.Click
+    Private Sub Center_Btn_Click(sender As Object, e As EventArgs) Handles Center_Btn.Click
         If Main.OEfound = True Then
             If String.IsNullOrEmpty(lastPilot.lat) = False AndAlso String.IsNullOrEmpty(lastPilot.lon) = False Then
                 OziDotNet.oziCenterMapAtPosition(CType(lastPilot.lat, Double), CType(lastPilot.lon, Double))

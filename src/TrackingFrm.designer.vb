@@ -92,7 +92,7 @@ Partial Class TrackingFrm
         Me.projectedTrackColour_btn = New System.Windows.Forms.Button()
         Me.crewColour_Btn = New System.Windows.Forms.Button()
         Me.cPicker = New System.Windows.Forms.Button()
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.Reset_Btn = New System.Windows.Forms.Button()
         Me.ShowData2_Btn = New System.Windows.Forms.Button()
         Me.ShowData_Btn = New System.Windows.Forms.Button()
         Me.ClearDataBtn1 = New System.Windows.Forms.Button()
@@ -759,7 +759,7 @@ Partial Class TrackingFrm
         Me.T_Settings.Controls.Add(Me.EditCB, 0, 12)
         Me.T_Settings.Controls.Add(Me.moveCB, 1, 12)
         Me.T_Settings.Controls.Add(Me.cPicker, 2, 12)
-        Me.T_Settings.Controls.Add(Me.Button3, 0, 13)
+        Me.T_Settings.Controls.Add(Me.Reset_Btn, 0, 13)
         Me.T_Settings.Controls.Add(Me.ShowData2_Btn, 1, 13)
         Me.T_Settings.Controls.Add(Me.ShowData_Btn, 2, 13)
         Me.T_Settings.Controls.Add(Me.ClearDataBtn1, 0, 14)
@@ -871,12 +871,12 @@ Partial Class TrackingFrm
         Me.cPicker.Name = "cPicker"
         Me.cPicker.Text = "Colour"
         '
-        'Button3
+        'Reset_Btn
         '
-        Me.Button3.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Button3.Margin = New System.Windows.Forms.Padding(1)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Text = "Reset"
+        Me.Reset_Btn.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Reset_Btn.Margin = New System.Windows.Forms.Padding(1)
+        Me.Reset_Btn.Name = "Reset_Btn"
+        Me.Reset_Btn.Text = "Reset"
         '
         'ShowData2_Btn
         '

@@ -84,7 +84,7 @@ Partial Public Class TrackingFrm
     Friend WithEvents Windreading1 As Windreading
     Friend WithEvents EditCB As System.Windows.Forms.CheckBox
     Friend WithEvents cPicker As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Reset_Btn As System.Windows.Forms.Button
     Friend WithEvents Label30 As Label
     Friend WithEvents moveCB As CheckBox
     Friend WithEvents T_Pilots As FlowLayoutPanel

@@ -188,7 +188,7 @@ Public Class MapTests
         Form.settingsBtn.PerformClick()
         Form.EditList_Btn.PerformClick()
         ' .NET raises CellClick with row -1 for a header click (Mono raises none): no colour dialog.
-        Invoke(Form, "RetDGV_CellClick", Form.TrackedDGV, New DataGridViewCellEventArgs(9, -1))
+        Invoke(Form, "TrackedDGV_CellClick", Form.TrackedDGV, New DataGridViewCellEventArgs(9, -1))
         With Form.TrackedDGV.Rows(3)
             .Cells("width").Value = 4 : .Cells("colour").Value = Color.Blue.ToArgb : .Cells("pilot").Value = "Dana"
         End With

@@ -101,7 +101,7 @@ Public Class SessionTests
             Assert.NotEqual(Color.SandyBrown.ToArgb(), Settings.c1.ToArgb())
             Assert.Equal(.ALT_data.BackColor.ToArgb(), Settings.c1.ToArgb())
             Assert.Equal(OTGeo.Geo.GetContrastingColor(Settings.c1).ToArgb(), Settings.c1f.ToArgb())
-            .Button3.PerformClick()
+            .Reset_Btn.PerformClick()
             Assert.Equal(Color.SandyBrown.ToArgb(), .ALT_data.BackColor.ToArgb())
             Assert.Equal(OTGeo.Geo.GetContrastingColor(Color.SandyBrown).ToArgb(), .ALT_data.ForeColor.ToArgb())
         End With
@@ -118,7 +118,7 @@ Public Class SessionTests
             .settingsBtn.PerformClick()
             .moveCB.Checked = True : .moveCB.Checked = False
             Assert.Equal(moved, Settings.FormOrder.Cast(Of String)().Where(Function(n) moved.Contains(n)))
-            .Button3.PerformClick()
+            .Reset_Btn.PerformClick()
             Assert.Equal({"T_Alt", "T_Hdg", "T_Spd", "T_WpName", "T_WpBrg", "T_WpDtg", "T_WpETE"}, PanelOrder())
             Assert.Equal(2, .MainFLP.Controls.GetChildIndex(.T_Alt))
         End With
