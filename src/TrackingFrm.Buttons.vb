@@ -361,18 +361,18 @@ Partial Public Class TrackingFrm
     End Sub
     Private Sub drawWpt_Btn_Click(sender As System.Object, e As System.EventArgs) Handles drawWpt_Btn.Click
         If oziTarget.Main.OEfound Then
-            Dim pilotname As String = iPilot.pilot
+            Dim wptName As String = iPilot.pilot
             If lastPilot.wp <> "" Then
                 Dim w1 As Integer
                 ' A nonzero result means a waypoint with this pilot's name exists. It is deleted
                 ' first so the new one does not duplicate it.
-                oziTarget.OziDotNet.oziGetWpNumberFromName(pilotname)
-                w1 = oziTarget.OziDotNet.oziGetWpNumberFromName(pilotname)
+                oziTarget.OziDotNet.oziGetWpNumberFromName(wptName)
+                w1 = oziTarget.OziDotNet.oziGetWpNumberFromName(wptName)
                 If w1 Then oziTarget.OziDotNet.oziDeleteWpByNumber(w1)
                 Dim bg As Integer = oziTarget.Maths.ColourToRGB(Color.Black.ToArgb)
                 Dim fg As Integer = oziTarget.Maths.ColourToRGB(Color.Pink.ToArgb)
-                oziTarget.OziDotNet.oziCreateWP(pilotname, -1, lastPilot.wlat, lastPilot.wlon, lastPilot.alt, -1, -1, 1, -1, bg, fg, -1, _
-                      "oziTarget Live - " & pilotname, 8, -1, -1)
+                oziTarget.OziDotNet.oziCreateWP(wptName, -1, lastPilot.wlat, lastPilot.wlon, lastPilot.alt, -1, -1, 1, -1, bg, fg, -1, _
+                      "oziTarget Live - " & wptName, 8, -1, -1)
             End If
         End If
     End Sub

@@ -159,11 +159,11 @@ Partial Public Class TrackingFrm
     Private Sub MakeButtons()
         ' Filters a copy so the button grid's row filter does not change the rows shown in
         ' TrackedDGV.
-        Dim o1 As DataTable = Plist.Copy
-        Dim o2 As New DataView(o1)
-        o2.RowFilter = "button = true"
+        Dim teamCopy As DataTable = Plist.Copy
+        Dim buttonView As New DataView(teamCopy)
+        buttonView.RowFilter = "button = true"
 
-        btnDGV.DataSource = o2
+        btnDGV.DataSource = buttonView
         With btnDGV
             .Columns(0).Visible = False
             .Columns(1).Visible = False
@@ -174,7 +174,7 @@ Partial Public Class TrackingFrm
             .Columns(6).Visible = False
             .Columns(7).Visible = False
             ' 30 pixels per button row with no header allowance. Only column 2 is shown.
-            .Height = o2.Count * 30
+            .Height = buttonView.Count * 30
         End With
         btnDGV.Refresh()
     End Sub
@@ -283,8 +283,8 @@ Partial Public Class TrackingFrm
         ' Runs only while the winds window is open and edits are not paused.
         If TWDGVPause Then Exit Sub
         If WindsOpen() = False Then Exit Sub
-        Dim wT1 As Windreading.wRDataTable = Windreading1.wR
-        dv3 = wT1.DefaultView
+        Dim windTable As Windreading.wRDataTable = Windreading1.wR
+        dv3 = windTable.DefaultView
         Dim dv As DataView = DS1.DT1.DefaultView
         dv.RowFilter = DataViewFilterEquals("ID", iPilot.PID)
         ' Oldest first, so a later reading at the same altitude replaces an earlier one.
@@ -292,24 +292,24 @@ Partial Public Class TrackingFrm
         If dv.Count = 0 Then Exit Sub
         For Each k In dv
             If IsDBNull(k.item("fwalt")) Then Continue For
-            Dim tstr As String = CStr(k.item("fwalt"))
-            Dim td As Double = 0
+            Dim altText As String = CStr(k.item("fwalt"))
+            Dim altValue As Double = 0
             ' Rows whose altitude is not numeric are skipped.
-            If Double.TryParse(tstr, td) = False Then Continue For
-            Dim t1 As Double = CDbl(k.item("fwalt"))
-            Dim t2 As Double = CDbl(k.item("fwdir"))
-            Dim t3 As Double = CDbl(k.item("fwspd"))
-            dv3.RowFilter = DataViewFilterEquals("Alt", t1.ToString(CultureInfo.InvariantCulture))
+            If Double.TryParse(altText, altValue) = False Then Continue For
+            Dim fwAlt As Double = CDbl(k.item("fwalt"))
+            Dim fwDir As Double = CDbl(k.item("fwdir"))
+            Dim fwSpd As Double = CDbl(k.item("fwspd"))
+            dv3.RowFilter = DataViewFilterEquals("Alt", fwAlt.ToString(CultureInfo.InvariantCulture))
             dv3.Sort = "Alt Desc"
             ' An existing reading at this altitude is deleted and re-added with the newer values.
             ' With more than one match, nothing is deleted or added.
             If dv3.Count = 1 Then dv3.Delete(0)
             If dv3.Count = 0 Then
-                Dim t4 As Windreading.wRRow = CType(wT1.NewRow, Windreading.wRRow)
-                t4.Alt = t1
-                t4.Dir = t2
-                t4.Spd = t3
-                wT1.Rows.Add(t4)
+                Dim windRow As Windreading.wRRow = CType(windTable.NewRow, Windreading.wRRow)
+                windRow.Alt = fwAlt
+                windRow.Dir = fwDir
+                windRow.Spd = fwSpd
+                windTable.Rows.Add(windRow)
             End If
         Next
         TeamWindsBS.Sort = "Alt DESC"

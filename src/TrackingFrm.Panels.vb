@@ -60,17 +60,17 @@ Partial Public Class TrackingFrm
         modifyme = sender
         indexNo = sender
         cPicker.BackColor = CType(sender, Control).BackColor
-        Dim s = New List(Of Integer)
-        s.Add(Maths.ColourToRGB(ALT_data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(HDG_data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(SPD_data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(WPT_Data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(BRG_Data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(DTG_data.BackColor.ToArgb))
-        s.Add(Maths.ColourToRGB(ETE_data.BackColor.ToArgb))
+        Dim customColours = New List(Of Integer)
+        customColours.Add(Maths.ColourToRGB(ALT_data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(HDG_data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(SPD_data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(WPT_Data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(BRG_Data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(DTG_data.BackColor.ToArgb))
+        customColours.Add(Maths.ColourToRGB(ETE_data.BackColor.ToArgb))
         ' Duplicates are removed so that panels sharing a colour fill only one custom-colour slot
         ' in the dialog.
-        Dim distinctData() As Integer = s.Distinct.ToArray
+        Dim distinctData() As Integer = customColours.Distinct.ToArray
         Dim cd As ColorDialog = New ColorDialog() With {
             .Color = sender.BackColor(),
             .AnyColor = False,
@@ -110,9 +110,9 @@ Partial Public Class TrackingFrm
         ' Panel.
         If sender.Parent.GetType Is GetType(FlowLayoutPanel) Then CType(sender.parent, FlowLayoutPanel).BorderStyle = BorderStyle.FixedSingle
         If sender.Parent.GetType Is GetType(Panel) Then
-            Dim e1 As Panel = CType(sender.parent, Panel)
-            e1.BorderStyle = BorderStyle.FixedSingle
-            e1.BackColor = System.Drawing.Color.Black
+            Dim parentPanel As Panel = CType(sender.parent, Panel)
+            parentPanel.BorderStyle = BorderStyle.FixedSingle
+            parentPanel.BackColor = System.Drawing.Color.Black
         End If
         If sender.Parent.GetType Is GetType(TableLayoutPanel) Then CType(sender.parent, Panel).BackColor = System.Drawing.Color.Black
     End Sub
@@ -197,9 +197,9 @@ Partial Public Class TrackingFrm
         If Main.OEfound = True Then
             ' The waypoint deleted is the one whose name equals the pilot's name. A null or empty
             ' name deletes nothing.
-            Dim W = iPilot.pilot
-            If String.IsNullOrEmpty(W) = False Then
-                OziDotNet.oziDeleteWpByName(W)
+            Dim wptName = iPilot.pilot
+            If String.IsNullOrEmpty(wptName) = False Then
+                OziDotNet.oziDeleteWpByName(wptName)
             End If
         End If
     End Sub
@@ -310,13 +310,13 @@ Partial Public Class TrackingFrm
     ''' UTC+2 and Now at 12:30, gives 30 minutes. A future timestamp gives a negative span.
     ''' </summary>
     Private Function DeltaTimeCalc(ts As String) As TimeSpan
-        Dim z1 As DateTime = DateTime.MinValue
-        If Not DateTime.TryParse(ts, z1) Then
+        Dim parsed As DateTime = DateTime.MinValue
+        If Not DateTime.TryParse(ts, parsed) Then
             Return New TimeSpan
         Else
-            Dim s = CDate(ts)
-            s = s.ToLocalTime
-            Return Now - s
+            Dim pointTime = CDate(ts)
+            pointTime = pointTime.ToLocalTime
+            Return Now - pointTime
         End If
     End Function
 #End Region
