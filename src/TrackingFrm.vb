@@ -104,7 +104,7 @@ Partial Public Class TrackingFrm
 
 #Region "fields"
 
-    ''' <summary>Minimum / maximum data-source socket timeout in seconds (default is in <see cref="TrackingHttpSecurity"/> / <see cref="ResultData.DownloadTimeoutSeconds"/>).</summary>
+    ''' <summary>Minimum / maximum download timeout in seconds (see <see cref="GetTrackingDownloadTimeoutMs"/>).</summary>
     Private Const TrackingDownloadTimeoutMinSeconds As Integer = 8
     ''' <summary>
     ''' In milliseconds these bounds are 8000 and 180000.
@@ -138,14 +138,14 @@ Partial Public Class TrackingFrm
     Dim ignoreBefore As DateTime
 
     ''' <summary>
-    ''' Restore <see cref="Settings"/> values after save/update (<c>Tracking_0</c> / <c>TrackingFrm</c>).
+    ''' Saves and loads the team list, tracking data, winds and last pilot (<see cref="persistence"/>).
     ''' </summary>
     Dim _persistence As TrackingPersistence
     Private settingsFrm As TrackingSettingsFrm
     Private windsFrm As TrackingWindsFrm
     ''' <summary>Gap between the pop-out window and the main form (HideBtn is hidden by design).</summary>
     Private Const SettingsFormMargin As Integer = 3
-    ''' <summary>Inset between pop-out form edge and the <b>Settings</b> group (<see cref="TrackingSettingsFrm.TableLayoutPanel2"/> padding).</summary>
+    ''' <summary>Inset between pop-out form edge and the <b>Settings</b> group (<see cref="TrackingSettingsFrm"/> padding).</summary>
     Private Const SettingsPanelInset As Integer = 4
     ''' <summary>Inset from the <b>Stream</b> panel border (<see cref="StreamP"/> padding).</summary>
     Private Const StreamGroupContentPadding As Integer = 2
