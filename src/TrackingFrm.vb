@@ -183,7 +183,7 @@ Partial Public Class TrackingFrm
     Dim drawProjection As Boolean
     Dim latscale As Double
     Dim lonscale As Double
-    Dim calposition2 As Double
+    Dim calPosition2 As Double
     Dim lastcount As Integer
     Dim rtd As Boolean
 
